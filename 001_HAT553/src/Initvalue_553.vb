@@ -1,4 +1,4 @@
-Imports SmartGen.Common
+Imports NorleNix.Common
 
 ''' <summary>
 ''' Each array's upper bound is its Config enum's 总数 minus one. For example, Config_2000.总数 = 31
