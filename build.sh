@@ -7,7 +7,8 @@ if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command
   apt-get update && DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete xvfb socat fonts-wqy-microhei || exit 1
 fi
 
-for project in 001_HAT553/src/HAT553.vbproj 001_HAT553/example/HAT553.Example.vbproj 001_HAT553/tests/HAT553.Tests.vbproj; do
+for project in 001_HAT553/src/HAT553.vbproj 001_HAT553/example/HAT553.Example.vbproj 001_HAT553/tests/HAT553.Tests.vbproj \
+  stubs/HAT530P_Device/HAT530P_Device.vbproj; do
   dotnet build "$project" -nologo -v q || exit 1
 done
 
