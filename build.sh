@@ -8,7 +8,7 @@ if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command
 fi
 
 for project in 001_HAT553/src/HAT553.vbproj 001_HAT553/example/HAT553.Example.vbproj 001_HAT553/tests/HAT553.Tests.vbproj \
-  stubs/HAT530P_Device/HAT530P_Device.vbproj; do
+  002_HAT530P/src/HAT530P.vbproj stubs/HAT530P_Device/HAT530P_Device.vbproj; do
   dotnet build "$project" -nologo -v q || exit 1
 done
 

@@ -53,7 +53,7 @@ Namespace Global.NorleNix.Common
 #Region "窗口部件"
         Public MainForm As Form
         Public ToolStripLabel4 As New ToolStripLabel With {.Visible = False}
-        Public ToolStripTextBox4 As New ToolStripTextBox With {.Visible = False, .ReadOnly = True}
+        Public ToolStripTextBox4 As New ToolStripTextBox With {.Visible = False, .ReadOnly = True, .Width = 150}
         Public ToolStripProgressBar1 As New ToolStripProgressBar With {.Visible = False}
         Public WithEvents ToolStripButtonExit As New ToolStripButton("取消") With {.Visible = False}
 

@@ -36,6 +36,8 @@ Module Mod_Enum_530P
     ''' &amp;H26AC = 9900; the 20 ModuleInfo members cover 9900-9919.
     ''' </summary>
     Public Addr_ModuleInfo As UShort = &H26AC
+    '图片数据起始地址,每个寄存器两个字节,高字节在前
+    Public Addr_Picture As UShort = &H4E20
 
 #Region "05功能码地址定义"
     '05 操作地址
