@@ -82,9 +82,6 @@ Public Class CycleTests
 
     <Fact>
     Public Sub WriteCalibrationSkipsEmptyEntries()
-        For i As Integer = 0 To 13
-            JZDataBuf(i) = &HFFFF
-        Next
         JZDataBuf(2) = 777
         ComCmd.WriteJZData = Mod_Enum_530P.Addr_Adjust
         Dim Writes() As String = Device.WritesDuring(Sub() RunCycle(Function() ComCmd.WriteJZData = 0))

@@ -77,6 +77,9 @@ Public MustInherit Class DeviceTests
         ComCmd = New _ComCmd : Cmd = New _Cmd
         WorkNum = 1 : ModAddr = 1 : WriteModaddr = 0 : OperatePower = 1 : RemoteContorlFlag = 1
         JZCSFlag = False : USB_Com = False
+        For i As Integer = 0 To UBound(JZDataBuf)
+            JZDataBuf(i) = &HFFFF '窗口里空的校准格
+        Next
     End Sub
 
     Protected Sub RunCycle(Served As Func(Of Boolean))

@@ -20,9 +20,6 @@ Public Class RuleTests
 
     <Fact>
     Public Sub JZFFFFEnableWritesEmptyEntriesForOneWriteOnly()
-        For i As Integer = 0 To 13
-            JZDataBuf(i) = &HFFFF
-        Next
         Cmd.JZFFFFEnable = True
         ComCmd.WriteJZData = Mod_Enum_530P.Addr_Adjust
         Assert.Equal(14, Device.WritesDuring(Sub() RunCycle(Function() ComCmd.WriteJZData = 0)).Length)
