@@ -67,7 +67,7 @@ Module WorkMain_530P
                             End If
                             Thread.Sleep(50)
                         Else
-                            MsgboxShow(Info(ParaSet_530P.info_Text.密码错误或无权操作))
+                            MsgboxShow(Info(ParaSet_530P.info_Text.密码错误或无权操作)) : WriteModaddr = 0
                         End If
 
                     End If

@@ -43,7 +43,7 @@ Public Class RuleTests
     Public Sub ModuleAddressNeedsTheRight()
         OperatePower = 2 : WriteModaddr = 5
         Assert.Empty(Device.WritesDuring(Sub() Main_BigCycle()))
-        Assert.Equal(5, WriteModaddr)
+        Assert.Equal(0, WriteModaddr) '拒绝后不再每个周期重复提示
     End Sub
 
     <Fact>
