@@ -59,7 +59,7 @@ Module WorkMain_530P
                             TestConnect = True
                             ' Modbus function 6 is sent to broadcast address 0, so the new address
                             ' reaches the device whatever its current one is.
-                            If ReadWriteData(&H0, &H6, Addr_Config_3400 + 0, WriteModaddr) Then
+                            If ReadWriteData(&H0, &H6, Addr_Config_3400 + Config_3400.模块地址, WriteModaddr) Then
                                 ' WriteModaddr is cleared only on success, so a failed address
                                 ' write is retried on every cycle.
                                 WorkNum = 0 : WriteModaddr = 0
@@ -72,11 +72,10 @@ Module WorkMain_530P
 
                     End If
                     '********************************************
-                    If Not ReadWriteData(ModAddr, &H3, Addr_Monitor, 41) Then
+                    If Not ReadWriteData(ModAddr, &H3, Addr_Monitor, Monitor.总数) Then
                         WorkNum = 0 : Exit Sub
                     End If
                     InData.CopyTo(RealTimeData, 0)
-                    Dim test1 As UShort = RealTimeData(0)
                     If ComCmd.RMonitorConfig Then
                         ' The settings are re-read only when times is 0. Times counts 0..interval
                         ' and wraps, so with interval 20 this happens once per 21 monitor reads.
@@ -152,8 +151,8 @@ Module WorkMain_530P
                     If Not ComCmd.ReadJZData Then Exit Sub
                     ' ReadJZData is not cleared here, so the 14 registers are read again on every
                     ' pass while it stays set.
-                    If Not ReadWriteData(ModAddr, &H3, &H7D0, &HE, 0) Then WorkNum = 0 : Exit Sub
-                    For i As Integer = 0 To 13
+                    If Not ReadWriteData(ModAddr, &H3, Addr_Adjust, Adjust.总数, 0) Then WorkNum = 0 : Exit Sub
+                    For i As Integer = 0 To Adjust.总数 - 1
                         JZSJData(i) = InData(i)
                     Next
                     JZCSFlag = True
@@ -281,16 +280,16 @@ Module WorkMain_530P
 #Region "ModuleInfo"
     Public Function ReadMoudleInfo() As Boolean
         ' On failure the function returns its default False.
-        If Not ReadWriteData(ModAddr, &H3, Addr_ModuleInfo, &H14) Then debugPrint("553线程读取型号出错") : Exit Function
+        If Not ReadWriteData(ModAddr, &H3, Addr_ModuleInfo, ModuleInfo.总数) Then debugPrint("553线程读取型号出错") : Exit Function
         ReadMoudleInfo = True
         InData.CopyTo(ModuleData, 0)
-        ContrMonitorName = getContrType(ModuleData(16))
+        ContrMonitorName = getContrType(ModuleData(ModuleInfo.产品型号))
         ' Versions are stored in tenths, so 23 shows as "V2.3". Date fields are padded to two
         ' digits each.
-        ContrMonitorSofVersion = "V" + Format(ModuleData(5) / 10, "0.0")
-        ContrMonitorHardVersion = "V" + Format(ModuleData(10) / 10, "0.0")
-        ContrMonitorSofVersionDate = Format(ModuleData(7), "00") & "-" & Format(ModuleData(8), "00") & "-" & Format(ModuleData(9), "00")
-        ContrMonitorHardVersionDate = Format(ModuleData(12), "00") & "-" & Format(ModuleData(13), "00") & "-" & Format(ModuleData(14), "00")
+        ContrMonitorSofVersion = "V" + Format(ModuleData(ModuleInfo.软件版本) / 10, "0.0")
+        ContrMonitorHardVersion = "V" + Format(ModuleData(ModuleInfo.硬件版本) / 10, "0.0")
+        ContrMonitorSofVersionDate = Format(ModuleData(ModuleInfo.软件发布年), "00") & "-" & Format(ModuleData(ModuleInfo.软件发布月), "00") & "-" & Format(ModuleData(ModuleInfo.软件发布日), "00")
+        ContrMonitorHardVersionDate = Format(ModuleData(ModuleInfo.硬件发布年), "00") & "-" & Format(ModuleData(ModuleInfo.硬件发布月), "00") & "-" & Format(ModuleData(ModuleInfo.硬件发布日), "00")
     End Function
 #End Region
 
